@@ -198,8 +198,8 @@ Partial Public Class Insurance_DLInvoiceDetails
                 sbOPInvoices.AppendLine("<td style='width:5%;padding-left:10px;text-align:right;font-weight:bold;' class='content'>" & FormatNumber(CType(Val(dtInvoices.Compute("sum(Copayper)", "")), Double), CInt(hdnDecimal.Value), , , ) & "</td>")
                 ' Ceil here holds the OPCEILING of the last row read in the loop, not the maximum
                 ' computed for the label. The adjusted totals are chosen only when that last value
-                ' is nonzero.
-                If Total = "OPC" And Ceil <> 0 Then
+                ' is nonzero and the summed co-pay exceeds it; otherwise the plain sums are shown.
+                If Total = "OPC" And Ceil <> 0 And TotCopay > Ceil Then
 
                     sbOPInvoices.AppendLine("<td style='width:7%;padding-left:10px;text-align:right;font-weight:bold;' class='content'>" & FormatNumber(Convert.ToDouble(TOtptpay), CInt(hdnDecimal.Value), , , ) & "</td>")
                     sbOPInvoices.AppendLine("<td style='width:6%;padding-left:10px;text-align:right;font-weight:bold;' class='content'>" & FormatNumber(Convert.ToDouble(Totclaim), CInt(hdnDecimal.Value), , , ) & "</td>")

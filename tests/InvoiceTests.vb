@@ -28,6 +28,15 @@ Public Class InvoiceTests
     End Sub
 
     <Fact>
+    Public Sub OPCUnderTheCeilingShowsThePlainSums()
+        Dim ModuleNo As String = NewModuleNo()
+        AddOPItem(ModuleNo, "OPC", "Consult", 100, 100, 900, 400)
+        AddOPItem(ModuleNo, "OPC", "CBC", 50, 50, 450, 400)
+        Dim Cells = Rows(GetPage("?Call=OPBills&ModuleNo=" & ModuleNo & "&Module=OPC&exzero=N"))
+        Assert.Equal({"150.00", "1,350.00"}, Cells(2).Skip(5))
+    End Sub
+
+    <Fact>
     Public Sub ExzeroDropsItemsWithoutAClaimFromRowsAndTotals()
         Dim ModuleNo As String = NewModuleNo()
         AddOPItem(ModuleNo, "OPD", "Paid", 0, 0, 500, 0)
