@@ -78,7 +78,8 @@ Public Class InvoiceTests
         Try
             Dim Html As String = GetPage("?Call=IPBills&ModuleNo=" & ModuleNo)
             Assert.Contains("id=""hdnDecimal"" type=""hidden"" value=""3""", Html)
-            Assert.Equal({"1,000.000", "450.000"}, {Rows(Html)(0)(6), Rows(Html)(0)(11)})
+            Dim Item As String() = Rows(Html)(0)
+            Assert.Equal({"1,000.000", "450.000"}, {Item(6), Item(11)})
         Finally
             Execute("UPDATE HospitalSettings SET HospitalDecimal = 2")
         End Try

@@ -22,9 +22,10 @@ Public Module Site
         End Using
     End Function
 
+    Private ReadOnly ConnectionString As String = XDocument.Load(Path.Combine(Root, "src", "Web.config"))...<connectionStrings>.<add>.@connectionString
+
     Public Sub Execute(ByVal Sql As String, ParamArray Values() As Object)
-        Dim Config = XDocument.Load(Path.Combine(Root, "src", "Web.config"))
-        Using con As New MySqlConnection(Config...<connectionStrings>.<add>.@connectionString)
+        Using con As New MySqlConnection(ConnectionString)
             con.Open()
             Using cmd As New MySqlCommand(Sql, con)
                 For i = 0 To Values.Length - 1
