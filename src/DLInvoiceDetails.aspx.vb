@@ -191,11 +191,11 @@ Partial Public Class Insurance_DLInvoiceDetails
                 ' The span of six covers the serial, date, code, name, internal code and unit
                 ' columns, so the totals line up under Gross Amount.
                 sbOPInvoices.AppendLine("<td style='font-weight:bold;text-align:right;' colspan='6'>Total</td>")
-                sbOPInvoices.AppendLine("<td style='width:5%;padding-left:10px;text-align:right;font-weight:bold;' class='content'>" & FormatNumber(CType(Val(dtInvoices.Compute("sum(Gross)", "")), Double), CInt(hdnDecimal.Value), , , ) & "</td>")
-                sbOPInvoices.AppendLine("<td style='width:6%;padding-left:10px;text-align:right;font-weight:bold;' class='content'>" & FormatNumber(CType(Val(dtInvoices.Compute("sum(Discount)", "")), Double), CInt(hdnDecimal.Value), , , ) & "</td>")
-                sbOPInvoices.AppendLine("<td style='width:7%;padding-left:10px;text-align:right;font-weight:bold;' class='content'>" & FormatNumber(CType(Val(dtInvoices.Compute("sum(Deduct)", "")), Double), CInt(hdnDecimal.Value), , , ) & "</td>")
+                sbOPInvoices.AppendLine("<td style='width:5%;padding-left:10px;text-align:right;font-weight:bold;' class='content'>" & FormatNumber(Val(dtInvoices.Compute("sum(Gross)", "")), CInt(hdnDecimal.Value), , , ) & "</td>")
+                sbOPInvoices.AppendLine("<td style='width:6%;padding-left:10px;text-align:right;font-weight:bold;' class='content'>" & FormatNumber(Val(dtInvoices.Compute("sum(Discount)", "")), CInt(hdnDecimal.Value), , , ) & "</td>")
+                sbOPInvoices.AppendLine("<td style='width:7%;padding-left:10px;text-align:right;font-weight:bold;' class='content'>" & FormatNumber(Val(dtInvoices.Compute("sum(Deduct)", "")), CInt(hdnDecimal.Value), , , ) & "</td>")
                 ' This is a plain sum of the per-row co-pay percentages.
-                sbOPInvoices.AppendLine("<td style='width:5%;padding-left:10px;text-align:right;font-weight:bold;' class='content'>" & FormatNumber(CType(Val(dtInvoices.Compute("sum(Copayper)", "")), Double), CInt(hdnDecimal.Value), , , ) & "</td>")
+                sbOPInvoices.AppendLine("<td style='width:5%;padding-left:10px;text-align:right;font-weight:bold;' class='content'>" & FormatNumber(Val(dtInvoices.Compute("sum(Copayper)", "")), CInt(hdnDecimal.Value), , , ) & "</td>")
                 ' Ceil here holds the OPCEILING of the last row read in the loop, not the maximum
                 ' computed for the label. The adjusted totals are chosen only when that last value
                 ' is nonzero and the summed co-pay exceeds it; otherwise the plain sums are shown.
@@ -204,8 +204,8 @@ Partial Public Class Insurance_DLInvoiceDetails
                     sbOPInvoices.AppendLine("<td style='width:7%;padding-left:10px;text-align:right;font-weight:bold;' class='content'>" & FormatNumber(Convert.ToDouble(TOtptpay), CInt(hdnDecimal.Value), , , ) & "</td>")
                     sbOPInvoices.AppendLine("<td style='width:6%;padding-left:10px;text-align:right;font-weight:bold;' class='content'>" & FormatNumber(Convert.ToDouble(Totclaim), CInt(hdnDecimal.Value), , , ) & "</td>")
                 Else
-                    sbOPInvoices.AppendLine("<td style='width:7%;padding-left:10px;text-align:right;font-weight:bold;' class='content'>" & FormatNumber(CType(Val(dtInvoices.Compute("sum(Ptpay)", "")), Double), CInt(hdnDecimal.Value), , , ) & "</td>")
-                    sbOPInvoices.AppendLine("<td style='width:6%;padding-left:10px;text-align:right;font-weight:bold;' class='content'>" & FormatNumber(CType(Val(dtInvoices.Compute("sum(Claim)", "")), Double), CInt(hdnDecimal.Value), , , ) & "</td>")
+                    sbOPInvoices.AppendLine("<td style='width:7%;padding-left:10px;text-align:right;font-weight:bold;' class='content'>" & FormatNumber(Val(dtInvoices.Compute("sum(Ptpay)", "")), CInt(hdnDecimal.Value), , , ) & "</td>")
+                    sbOPInvoices.AppendLine("<td style='width:6%;padding-left:10px;text-align:right;font-weight:bold;' class='content'>" & FormatNumber(Val(dtInvoices.Compute("sum(Claim)", "")), CInt(hdnDecimal.Value), , , ) & "</td>")
                 End If
 
                 sbOPInvoices.AppendLine("</tr>")
@@ -310,12 +310,12 @@ Partial Public Class Insurance_DLInvoiceDetails
                 ' These totals are computed over every row returned by LoadIPInvoices, including
                 ' rows hidden by the claim check above. They can differ from the sum of the
                 ' visible cells.
-                sbIPInvoices.AppendLine("<td style='width:5%;padding-left:10px;text-align:right;font-weight:bold;' class='content'>" & FormatNumber(CType(Val(dtInvoices.Compute("sum(Gross)", "")), Double), CInt(hdnDecimal.Value), , , ) & "</td>")
-                sbIPInvoices.AppendLine("<td style='width:6%;padding-left:10px;text-align:right;font-weight:bold;' class='content'>" & FormatNumber(CType(Val(dtInvoices.Compute("sum(Discount)", "")), Double), CInt(hdnDecimal.Value), , , ) & "</td>")
-                sbIPInvoices.AppendLine("<td style='width:7%;padding-left:10px;text-align:right;font-weight:bold;' class='content'>" & FormatNumber(CType(Val(dtInvoices.Compute("sum(Deduct)", "")), Double), CInt(hdnDecimal.Value), , , ) & "</td>")
-                sbIPInvoices.AppendLine("<td style='width:5%;padding-left:10px;text-align:right;font-weight:bold;' class='content'>" & FormatNumber(CType(Val(dtInvoices.Compute("sum(Copayper)", "")), Double), CInt(hdnDecimal.Value), , , ) & "</td>")
-                sbIPInvoices.AppendLine("<td style='width:7%;padding-left:10px;text-align:right;font-weight:bold;' class='content'>" & FormatNumber(CType(Val(dtInvoices.Compute("sum(Ptpay)", "")), Double), CInt(hdnDecimal.Value), , , ) & "</td>")
-                sbIPInvoices.AppendLine("<td style='width:6%;padding-left:10px;text-align:right;font-weight:bold;' class='content'>" & FormatNumber(CType(Val(dtInvoices.Compute("sum(Claim)", "")), Double), CInt(hdnDecimal.Value), , , ) & "</td>")
+                sbIPInvoices.AppendLine("<td style='width:5%;padding-left:10px;text-align:right;font-weight:bold;' class='content'>" & FormatNumber(Val(dtInvoices.Compute("sum(Gross)", "")), CInt(hdnDecimal.Value), , , ) & "</td>")
+                sbIPInvoices.AppendLine("<td style='width:6%;padding-left:10px;text-align:right;font-weight:bold;' class='content'>" & FormatNumber(Val(dtInvoices.Compute("sum(Discount)", "")), CInt(hdnDecimal.Value), , , ) & "</td>")
+                sbIPInvoices.AppendLine("<td style='width:7%;padding-left:10px;text-align:right;font-weight:bold;' class='content'>" & FormatNumber(Val(dtInvoices.Compute("sum(Deduct)", "")), CInt(hdnDecimal.Value), , , ) & "</td>")
+                sbIPInvoices.AppendLine("<td style='width:5%;padding-left:10px;text-align:right;font-weight:bold;' class='content'>" & FormatNumber(Val(dtInvoices.Compute("sum(Copayper)", "")), CInt(hdnDecimal.Value), , , ) & "</td>")
+                sbIPInvoices.AppendLine("<td style='width:7%;padding-left:10px;text-align:right;font-weight:bold;' class='content'>" & FormatNumber(Val(dtInvoices.Compute("sum(Ptpay)", "")), CInt(hdnDecimal.Value), , , ) & "</td>")
+                sbIPInvoices.AppendLine("<td style='width:6%;padding-left:10px;text-align:right;font-weight:bold;' class='content'>" & FormatNumber(Val(dtInvoices.Compute("sum(Claim)", "")), CInt(hdnDecimal.Value), , , ) & "</td>")
 
                 sbIPInvoices.AppendLine("</tr>")
             Else
