@@ -56,7 +56,7 @@ Partial Public Class Insurance_DLInvoiceDetails
         Dim dtInvoices As DataTable = New DataTable
         Dim HospitalSettingsDto As HospitalSettingsDto
         Dim sbOPInvoices As StringBuilder = New StringBuilder()
-        Dim Total As String
+        Dim ModuleCode As String
         Dim Ceil, TotCopay As Decimal
         Dim NewClaim, Diff, copay As Decimal
         Dim deduct As Decimal
@@ -72,8 +72,8 @@ Partial Public Class Insurance_DLInvoiceDetails
         Dim H As Integer
         Try
             ModuleNo = Request.QueryString("ModuleNo")
-            Total = Request.QueryString("Module")
-            dtInvoices = DiagnobllObj.GetOPInvoices(ModuleNo, Total)
+            ModuleCode = Request.QueryString("Module")
+            dtInvoices = DiagnobllObj.GetOPInvoices(ModuleNo, ModuleCode)
             If Request("exzero").ToString = "Y" Then
 
                 ' With exzero=Y, rows whose Claim is zero or negative are removed before rows and
@@ -85,7 +85,7 @@ Partial Public Class Insurance_DLInvoiceDetails
 
             End If
 
-            If Total = "OPC" Then
+            If ModuleCode = "OPC" Then
                 If dtInvoices.Rows.Count > 0 Then
                     ' The ceiling block is shown only for OPC with at least one row.
                     RunScript("$('#DivCeil').css('display','block');", True)
@@ -126,7 +126,7 @@ Partial Public Class Insurance_DLInvoiceDetails
                 repage = 1
                 H = 0
                 For Each drInvoices In dtInvoices.Rows
-                    If Total = "OPC" Then
+                    If ModuleCode = "OPC" Then
                         ' This runs inside the per-row loop, so Ceil and copay follow the current
                         ' row. A null OPCEILING or Copayment makes CType throw, and the catch
                         ' block then shows the error instead of the table.
@@ -199,7 +199,7 @@ Partial Public Class Insurance_DLInvoiceDetails
                 ' Ceil here holds the OPCEILING of the last row read in the loop, not the maximum
                 ' computed for the label. The adjusted totals are chosen only when that last value
                 ' is nonzero and the summed co-pay exceeds it; otherwise the plain sums are shown.
-                If Total = "OPC" And Ceil <> 0 And TotCopay > Ceil Then
+                If ModuleCode = "OPC" And Ceil <> 0 And TotCopay > Ceil Then
 
                     sbOPInvoices.AppendLine("<td style='width:7%;padding-left:10px;text-align:right;font-weight:bold;' class='content'>" & FormatNumber(Convert.ToDouble(TOtptpay), CInt(hdnDecimal.Value), , , ) & "</td>")
                     sbOPInvoices.AppendLine("<td style='width:6%;padding-left:10px;text-align:right;font-weight:bold;' class='content'>" & FormatNumber(Convert.ToDouble(Totclaim), CInt(hdnDecimal.Value), , , ) & "</td>")
