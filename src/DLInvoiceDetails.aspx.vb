@@ -62,7 +62,7 @@ Partial Public Class Insurance_DLInvoiceDetails
         Dim deduct As Decimal
         Dim drInvoices As DataRow
         Dim slno As Integer
-        Dim repage As Integer = 0
+        Dim SerialNo As Integer = 0
         Dim Success As Boolean
         Dim ModuleNo As String
         Dim PatPay As Decimal
@@ -123,7 +123,7 @@ Partial Public Class Insurance_DLInvoiceDetails
 
             sbOPInvoices.AppendLine("</thead>")
             If dtInvoices.Rows.Count > 0 Then
-                repage = 1
+                SerialNo = 1
                 H = 0
                 For Each drInvoices In dtInvoices.Rows
                     If ModuleCode = "OPC" Then
@@ -167,7 +167,7 @@ Partial Public Class Insurance_DLInvoiceDetails
                     sbOPInvoices.AppendLine("<tr>")
 
 
-                    sbOPInvoices.AppendLine("<td style='width:3%;' class='content'><label id='slindx'>" & repage & "</label>")
+                    sbOPInvoices.AppendLine("<td style='width:3%;' class='content'><label id='slindx'>" & SerialNo & "</label>")
                     ' The invariant culture fixes the date layout and the AM/PM marker, so the
                     ' output does not depend on the server's culture.
                     sbOPInvoices.AppendLine("<td style='width:11%;' class='content'>" & CDate(drInvoices("InvDate")).ToString("dd/MM/yyyy hh:mm:ss tt", CultureInfo.InvariantCulture) & "</td>")
@@ -184,7 +184,7 @@ Partial Public Class Insurance_DLInvoiceDetails
                     sbOPInvoices.AppendLine("<td style='width:7%;padding-left:5px;text-align:right;' class='content'>" & FormatNumber(CDbl(drInvoices("Ptpay")), CInt(hdnDecimal.Value), , , ) & "</td>")
                     sbOPInvoices.AppendLine("<td style='width:6%;padding-left:5px;text-align:right;' class='content'>" & FormatNumber(CDbl(drInvoices("Claim")), CInt(hdnDecimal.Value), , , ) & "</td>")
                     sbOPInvoices.AppendLine("</tr>")
-                    repage = repage + 1
+                    SerialNo = SerialNo + 1
                     H = H + 1
                 Next
                 sbOPInvoices.AppendLine("<tr>")
@@ -243,7 +243,7 @@ Partial Public Class Insurance_DLInvoiceDetails
         Dim sbIPInvoices As StringBuilder = New StringBuilder()
         Dim drInvoices As DataRow
         Dim ModuleNo As String
-        Dim repage As Integer = 0
+        Dim SerialNo As Integer = 0
         Dim Success As Boolean
         Dim OPDate As Date
         Try
@@ -270,13 +270,13 @@ Partial Public Class Insurance_DLInvoiceDetails
             sbIPInvoices.AppendLine("</tr>")
             sbIPInvoices.AppendLine("</thead>")
             If dtInvoices.Rows.Count > 0 Then
-                repage = 1
+                SerialNo = 1
                 For Each drInvoices In dtInvoices.Rows
                     OPDate = CDate(drInvoices("InvDate"))
 
                     ' A row is listed only if its claim, rounded to the hospital's decimals, is
                     ' above zero. With two decimals a claim of 0.004 becomes 0.00 and the row is
-                    ' hidden. repage advances only for listed rows, so serial numbers stay
+                    ' hidden. SerialNo advances only for listed rows, so serial numbers stay
                     ' consecutive.
                     If CType(FormatNumber(CDbl(drInvoices("Claim")), CInt(hdnDecimal.Value), , , ), Double) > 0 Then
 
@@ -285,7 +285,7 @@ Partial Public Class Insurance_DLInvoiceDetails
                         sbIPInvoices.AppendLine("<tr>")
 
 
-                        sbIPInvoices.AppendLine("<td style='width:3%' class='content'><label id='slindx'>" & repage & "</label>")
+                        sbIPInvoices.AppendLine("<td style='width:3%' class='content'><label id='slindx'>" & SerialNo & "</label>")
                         sbIPInvoices.AppendLine("<td style='width:8%' class='content'>" & OPDate.ToString("dd/MM/yyyy hh:mm:ss tt", CultureInfo.InvariantCulture) & "</td>")
 
                         sbIPInvoices.AppendLine("<td style='width:8%' class='content'>" & HttpUtility.HtmlEncode(Convert.ToString(drInvoices("Cptcode"))) & "</td>")
@@ -302,7 +302,7 @@ Partial Public Class Insurance_DLInvoiceDetails
                         sbIPInvoices.AppendLine("<td style='width:6%;padding-left:10px;text-align:right;' class='content'>" & FormatNumber(CDbl(drInvoices("Claim")), CInt(hdnDecimal.Value), , , ) & "</td>")
 
                         sbIPInvoices.AppendLine("</tr>")
-                        repage = repage + 1
+                        SerialNo = SerialNo + 1
                     End If
                 Next
                 sbIPInvoices.AppendLine("<tr>")
