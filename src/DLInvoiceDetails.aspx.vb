@@ -245,7 +245,7 @@ Partial Public Class Insurance_DLInvoiceDetails
         Dim ModuleNo As String
         Dim SerialNo As Integer = 0
         Dim Success As Boolean
-        Dim OPDate As Date
+        Dim InvDate As Date
         Try
             ModuleNo = Request.QueryString("ModuleNo")
             dtInvoices = DiagnobllObj.LoadIPInvoices(ModuleNo)
@@ -272,7 +272,7 @@ Partial Public Class Insurance_DLInvoiceDetails
             If dtInvoices.Rows.Count > 0 Then
                 SerialNo = 1
                 For Each drInvoices In dtInvoices.Rows
-                    OPDate = CDate(drInvoices("InvDate"))
+                    InvDate = CDate(drInvoices("InvDate"))
 
                     ' A row is listed only if its claim, rounded to the hospital's decimals, is
                     ' above zero. With two decimals a claim of 0.004 becomes 0.00 and the row is
@@ -286,7 +286,7 @@ Partial Public Class Insurance_DLInvoiceDetails
 
 
                         sbIPInvoices.AppendLine("<td style='width:3%' class='content'><label id='slindx'>" & SerialNo & "</label>")
-                        sbIPInvoices.AppendLine("<td style='width:8%' class='content'>" & OPDate.ToString("dd/MM/yyyy hh:mm:ss tt", CultureInfo.InvariantCulture) & "</td>")
+                        sbIPInvoices.AppendLine("<td style='width:8%' class='content'>" & InvDate.ToString("dd/MM/yyyy hh:mm:ss tt", CultureInfo.InvariantCulture) & "</td>")
 
                         sbIPInvoices.AppendLine("<td style='width:8%' class='content'>" & HttpUtility.HtmlEncode(Convert.ToString(drInvoices("Cptcode"))) & "</td>")
                         sbIPInvoices.AppendLine("<td style='width:7%;white-space: pre-wrap;' class='content'>" & HttpUtility.HtmlEncode(Convert.ToString(drInvoices("Itemdesc"))) & "</td>")
